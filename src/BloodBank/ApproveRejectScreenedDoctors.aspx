@@ -1,4 +1,4 @@
-<%@ Page Language="VB" AutoEventWireup="false" CodeFile="ApproveRejectScreenedDoctors.aspx.vb" Inherits="BloodBank_ApproveRejectScreenedDoctors" enableSessionState="True" %>
+<%@ Page Language="VB" AutoEventWireup="false" CodeBehind="ApproveRejectScreenedDoctors.aspx.vb" Inherits="BloodBank_ApproveRejectScreenedDoctors" enableSessionState="True" %>
 
 <!DOCTYPE html PUBLIC "-//W3C//DTD XHTML 1.0 Transitional//EN" "http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd">
 <html xmlns="http://www.w3.org/1999/xhtml">
@@ -138,7 +138,7 @@
 
 
             <div>
-                <asp:UpdatePanel runat="server" ID="UPDpanel" style="width: 100%; height: 100%; box-sizing: border-box;">
+                <asp:UpdatePanel runat="server" ID="UPDpanel">
                     <ContentTemplate>
                         <div class="row">
                             <div class="col-12 p-1">
@@ -251,7 +251,7 @@
                                                         <%#Container.DataItem("LabTechnician")%>
                                                     </td>
                                                     <td style="width: 30%; padding: 5px;" align="left">
-                                                        <div id="Div2" runat="server" class="<%# IIf(Container.DataItem("BST_RECSTATUS") <> "Y","spanclass","") %>" style="<%#IIf(Request("Mode")="N","Display:none","") %>">
+                                                        <div id="Div2" runat="server" class='<%# IIf(Container.DataItem("BST_RECSTATUS") <> "Y","spanclass","") %>' style='<%#IIf(Request("Mode")="N","Display:none","") %>'>
                                                             <%#Container.DataItem("BleedingRecommendation")%>
                                                         </div>
                                                         <asp:DropDownList ID="DRPstatus" CssClass="Mandatory"
@@ -373,7 +373,7 @@
                                                         <%#Container.DataItem("LabTechnician")%>
                                                     </td>
                                                     <td style="width: 10%; padding: 5px; white-space: normal" align="left">
-                                                        <div runat="server" class="<%# IIf(Container.DataItem("BST_RECSTATUS") <> "Y","spanclass","") %>">
+                                                        <div runat="server" class='<%# IIf(Container.DataItem("BST_RECSTATUS") <> "Y","spanclass","") %>'>
                                                             <%#Container.DataItem("BleedingRecommendation")%>
                                                         </div>
                                                     </td>
@@ -478,7 +478,7 @@
                                                         <%#Container.DataItem("LabTechnician")%>
                                                     </td>
                                                     <td style="width: 10%; padding: 5px;" align="left">
-                                                        <div id="Div1" runat="server" class="<%# IIf(Container.DataItem("BST_RECSTATUS") <> "Y","spanclass","") %>">
+                                                        <div id="Div1" runat="server" class='<%# IIf(Container.DataItem("BST_RECSTATUS") <> "Y","spanclass","") %>'>
                                                             <%#Container.DataItem("BleedingRecommendation")%>
                                                         </div>
                                                     </td>
