@@ -22,10 +22,11 @@ start() {
         -o "-p 5433 -k /tmp -c listen_addresses=127.0.0.1" start >/dev/null
     psql -h 127.0.0.1 -p 5433 -U postgres -tAc "SELECT 1 FROM pg_database WHERE datname = 'bloodbank'" | grep -q 1 ||
         psql -h 127.0.0.1 -p 5433 -U postgres -qc "CREATE DATABASE bloodbank"
-    psql -h 127.0.0.1 -p 5433 -U postgres -d bloodbank -q -f "$top/src/schema.sql"
+    PGOPTIONS=--client-min-messages=warning psql -h 127.0.0.1 -p 5433 -U postgres -d bloodbank -q -f "$top/src/schema.sql"
     PATH=$top/stubs:$PATH setsid fastcgi-mono-server4 /applications=/:"$top/src" /socket=tcp:127.0.0.1:9000 \
         >"$run/fastcgi.log" 2>&1 &
     echo $! >"$run/fastcgi.pid"
+    for _ in $(seq 100); do (: </dev/tcp/127.0.0.1/9000) 2>/dev/null && break; sleep 0.2; done
     nginx -p "$top" -c host/nginx.conf
     echo "http://127.0.0.1:8080/BloodBank/ApproveRejectScreenedDoctors.aspx"
 }

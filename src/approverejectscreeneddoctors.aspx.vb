@@ -29,9 +29,9 @@ Partial Class BloodBank_ApproveRejectScreenedDoctors
                 ' In VB a Nothing string compares equal to "", so a missing Mode falls to the Else
                 ' branch without an error.
                 If Not IsNothing(Request("Mode")) And Request("Mode") = "N" Then
-                    CType(rptScreenedDetailsPending.Items(i).FindControl("DRPapprovalstatus"), DropDownList).SelectedValue = "Pending"
-                Else
                     CType(rptScreenedDetailsPending.Items(i).FindControl("DRPstatus"), DropDownList).SelectedValue = "P"
+                Else
+                    CType(rptScreenedDetailsPending.Items(i).FindControl("DRPapprovalstatus"), DropDownList).SelectedValue = "Pending"
                 End If
                 CType(rptScreenedDetailsPending.Items(i).FindControl("hidSelectedStatus"), HtmlInputHidden).Value = "Pending" 'Added on 22-Mar-17
             Next
@@ -99,9 +99,9 @@ Partial Class BloodBank_ApproveRejectScreenedDoctors
                 If Not IsNothing(Request("Mode")) And Request("Mode") = "N" Then
                     ' Setting SelectedValue to a value missing from the dropdown throws, so the
                     ' dropdown for each mode must offer these exact values.
-                    CType(rptScreenedDetailsPending.Items(i).FindControl("DRPapprovalstatus"), DropDownList).SelectedValue = "Pending"
-                Else
                     CType(rptScreenedDetailsPending.Items(i).FindControl("DRPstatus"), DropDownList).SelectedValue = "P"
+                Else
+                    CType(rptScreenedDetailsPending.Items(i).FindControl("DRPapprovalstatus"), DropDownList).SelectedValue = "Pending"
                 End If
                 CType(rptScreenedDetailsPending.Items(i).FindControl("hidSelectedStatus"), HtmlInputHidden).Value = "Pending" 'Added on 22-Mar-17
             Next
@@ -227,9 +227,9 @@ Partial Class BloodBank_ApproveRejectScreenedDoctors
         ' is clicked.
         For i As Integer = 0 To rptScreenedDetailsPending.Items.Count - 1
             If Not IsNothing(Request("Mode")) And Request("Mode") = "N" Then
-                CType(rptScreenedDetailsPending.Items(i).FindControl("DRPapprovalstatus"), DropDownList).SelectedValue = "Approved"
-            Else
                 CType(rptScreenedDetailsPending.Items(i).FindControl("DRPstatus"), DropDownList).SelectedValue = "A"
+            Else
+                CType(rptScreenedDetailsPending.Items(i).FindControl("DRPapprovalstatus"), DropDownList).SelectedValue = "Approved"
             End If
 
             CType(rptScreenedDetailsPending.Items(i).FindControl("hidSelectedStatus"), HtmlInputHidden).Value = "Approved" 'Added on 06-Mar-17
@@ -247,9 +247,9 @@ Partial Class BloodBank_ApproveRejectScreenedDoctors
     Protected Sub LNKrejectAll_Click(sender As Object, e As EventArgs) Handles LNKrejectAll.Click
         For i As Integer = 0 To rptScreenedDetailsPending.Items.Count - 1
             If Not IsNothing(Request("Mode")) And Request("Mode") = "N" Then
-                CType(rptScreenedDetailsPending.Items(i).FindControl("DRPapprovalstatus"), DropDownList).SelectedValue = "Rejected"
-            Else
                 CType(rptScreenedDetailsPending.Items(i).FindControl("DRPstatus"), DropDownList).SelectedValue = "R"
+            Else
+                CType(rptScreenedDetailsPending.Items(i).FindControl("DRPapprovalstatus"), DropDownList).SelectedValue = "Rejected"
             End If
             CType(rptScreenedDetailsPending.Items(i).FindControl("hidSelectedStatus"), HtmlInputHidden).Value = "Rejected" 'Added on 06-Mar-17
         Next
@@ -266,9 +266,9 @@ Partial Class BloodBank_ApproveRejectScreenedDoctors
     Protected Sub LNKresetAll_Click(sender As Object, e As EventArgs) Handles LNKresetAll.Click
         For i As Integer = 0 To rptScreenedDetailsPending.Items.Count - 1
             If Not IsNothing(Request("Mode")) And Request("Mode") = "N" Then
-                CType(rptScreenedDetailsPending.Items(i).FindControl("DRPapprovalstatus"), DropDownList).SelectedValue = "Pending"
-            Else
                 CType(rptScreenedDetailsPending.Items(i).FindControl("DRPstatus"), DropDownList).SelectedValue = "P"
+            Else
+                CType(rptScreenedDetailsPending.Items(i).FindControl("DRPapprovalstatus"), DropDownList).SelectedValue = "Pending"
             End If
             CType(rptScreenedDetailsPending.Items(i).FindControl("hidSelectedStatus"), HtmlInputHidden).Value = "Pending" 'Added on 06-Mar-17
         Next
@@ -330,12 +330,11 @@ Partial Class BloodBank_ApproveRejectScreenedDoctors
                 ' Rows whose value is empty or "P" are skipped and never saved, so only rows moved
                 ' off Pending reach the update.
                 If activity.Length > 0 AndAlso activity.ToUpper <> "P".ToUpper Then 'added on 03-Apr-18
+                    ' The reason field is shown only in Mode "N".
                     If Not IsNothing(Request("Mode")) And Request("Mode") = "N" Then
-                        ' In Mode "N" the reason is always blank, and txtReason is only read in
-                        ' the other mode.
-                        Reason = ""
-                    Else
                         Reason = CType(rptScreenedDetailsPending.Items(i).FindControl("txtReason"), HtmlInputText).Value.Trim
+                    Else
+                        Reason = ""
                     End If
 
                     Remarks = CType(rptScreenedDetailsPending.Items(i).FindControl("txtRemarks"), HtmlTextArea).Value.Trim
