@@ -9,7 +9,6 @@ top=$(cd "$(dirname "$0")" && pwd)
 run=$top/.run
 pgdata=/tmp/bloodbank-pg
 pgbin=$(ls -d /usr/lib/postgresql/*/bin | sort -V | tail -1)
-export MONO_IOMAP=all
 
 start() {
     mkdir -p "$run"
