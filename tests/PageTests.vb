@@ -147,6 +147,7 @@ Public Class PageTests
                 For Each name As String In {"ShowError(title, message)", "ShowSuccess()", "validateDr()", "loadTabs()"}
                     Assert.Contains("function " & name, text)
                 Next
+                Assert.Contains("window.close()", text)
             End If
         Next
     End Sub
