@@ -368,6 +368,9 @@ Partial Class BloodBank_ApproveRejectScreenedDoctors
         Catch ex As Exception
             Dim objGenfun As New GenFunction
             objGenfun.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
+            ' A failed update stops the loop, so the rows after it are not saved.
+            RunScript("ShowError('Warning','Sorry, the status could not be updated for every row');", False)
+            RunScript("$('#btnRegistration').removeAttr('disabled');", True)
         End Try
     End Sub
 #End Region
