@@ -344,7 +344,7 @@ Partial Class BloodBank_ApproveRejectScreenedDoctors
                     ' "Rejected" and "R" both become "R".
                     Dim activityStatus As String = Left(activity, 1)
                     ' Mode is passed on as received from the request and may be Nothing.
-                    objData = objBl.UpdateScreeningtTestDoctorApproval(strScreeningID, activityStatus, doCode, Trim(Session("HoCode")), Request("Mode"), Remarks, Reason)
+                    objData = objBl.UpdateScreeningTestDoctorApproval(strScreeningID, activityStatus, doCode, Trim(Session("HoCode")), Request("Mode"), Remarks, Reason)
                     '----Updated on 09-Jan-18 For Appoval and regection process updation
                     If objData = True And savestatus = False Then
                         savestatus = True

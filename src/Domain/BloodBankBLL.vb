@@ -27,9 +27,9 @@ Namespace Cylaza.Sysatro.CAS.Domain
         End Function
 
         ' True when the hospital's screening row was changed.
-        Public Function UpdateScreeningtTestDoctorApproval(ByVal screeningCode As String, ByVal status As String, ByVal doCode As String,
-                                                           ByVal hoCode As String, ByVal mode As String, ByVal remarks As String,
-                                                           ByVal reason As String) As Boolean
+        Public Function UpdateScreeningTestDoctorApproval(ByVal screeningCode As String, ByVal status As String, ByVal doCode As String,
+                                                          ByVal hoCode As String, ByVal mode As String, ByVal remarks As String,
+                                                          ByVal reason As String) As Boolean
             Using con As NpgsqlConnection = Connect()
                 con.Open()
                 Return NewCommand(con, "UPDATE bb_screenings SET approval_status = @status, do_code = @doCode, exam_remarks = @remarks, " &
