@@ -339,14 +339,14 @@ Partial Class BloodBank_ApproveRejectScreenedDoctors
 
                     Remarks = CType(rptScreenedDetailsPending.Items(i).FindControl("txtRemarks"), HtmlTextArea).Value.Trim
                     strScreeningID = CType(rptScreenedDetailsPending.Items(i).FindControl("hidScreeningCode"), HtmlInputHidden).Value.Trim
-                    Dim objData As Boolean
+                    Dim isUpdated As Boolean
                     ' Only the first letter is sent, so "Approved" and "A" both become "A", and
                     ' "Rejected" and "R" both become "R".
                     Dim activityStatus As String = Left(activity, 1)
                     ' Mode is passed on as received from the request and may be Nothing.
-                    objData = objBl.UpdateScreeningTestDoctorApproval(strScreeningID, activityStatus, doCode, Trim(Session("HoCode")), Request("Mode"), Remarks, Reason)
+                    isUpdated = objBl.UpdateScreeningTestDoctorApproval(strScreeningID, activityStatus, doCode, Trim(Session("HoCode")), Request("Mode"), Remarks, Reason)
                     '----Updated on 09-Jan-18 For Appoval and regection process updation
-                    If objData = True And savestatus = False Then
+                    If isUpdated = True And savestatus = False Then
                         savestatus = True
                     End If
                     '----Updated on 09-Jan-18 For Appoval and regection process updation
