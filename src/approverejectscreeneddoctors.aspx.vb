@@ -329,7 +329,7 @@ Partial Class BloodBank_ApproveRejectScreenedDoctors
                 Dim Remarks As String
                 ' Rows whose value is empty or Pending ("P" or "Pending") are skipped and never saved, so
                 ' only rows moved off Pending reach the update.
-                If activity.Length > 0 AndAlso Left(activity, 1).ToUpper <> "P".ToUpper Then 'added on 03-Apr-18
+                If activity.Length > 0 AndAlso Left(activity, 1).ToUpper <> "P" Then 'added on 03-Apr-18
                     ' The reason field is shown only in Mode "N".
                     If Not IsNothing(Request("Mode")) And Request("Mode") = "N" Then
                         Reason = CType(rptScreenedDetailsPending.Items(i).FindControl("txtReason"), HtmlInputText).Value.Trim
