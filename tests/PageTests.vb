@@ -1,4 +1,4 @@
-' The page's jobs through the running site. Each test starts from empty tables and inserts its own rows;
+' What the page does, through the running site. Each test starts from empty tables and inserts its own rows;
 ' the site's hospital (HoCode in web.config) is H001, and H002 stands for another one.
 Public Class PageTests
     Private Const Save As String = "Save [Alt+S]"
